@@ -303,7 +303,8 @@ Public Class Form1
         ' The focused index is 0-based, so 1 is added for display.
         Label1.Text = ListView1.FocusedItem.Index + 1 & " / " & ListView1.Items.Count
     End Sub
-    Private Sub ComboBox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox1.MouseClick
+    ' Mono raises no MouseClick for a ComboBox; its MouseUp stands for the click there.
+    Private Sub ComboBox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComboBox1.MouseClick, ComboBox1.MouseUp
         ' Clipboard text is only accepted when its first 22 characters are the channel link
         ' prefix.
         If Microsoft.VisualBasic.Left(Clipboard.GetText, 22) = "https://www.twitch.tv/" Then
