@@ -71,11 +71,12 @@ Public Class Form1
         Exit Sub
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        ' Errors are ignored line by line, so the restart below runs even when nothing is focused.
+        ' Errors are ignored line by line, so the restart below runs even when no row is selected.
         On Error Resume Next
         ' SubItems(2) is the third column, the plain channel URL. Index 0 is the empty image cell
-        ' and 1 is the info text.
-        Dim TextSelected As String = ListView1.Items(ListView1.FocusedItem.Index).SubItems(2).Text
+        ' and 1 is the info text. The selected row is read, as Mono gives the first row the focus
+        ' before any row is selected.
+        Dim TextSelected As String = ListView1.SelectedItems(0).SubItems(2).Text
         images.Images.RemoveAt(ListView1.FocusedItem.Index)
         ListView1.Items.RemoveAt(ListView1.FocusedItem.Index)
 
