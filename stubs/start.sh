@@ -13,7 +13,8 @@ fi
 if [ ! -f "$certs/server.pfx" ]; then
     mkdir -p "$certs"
     cd "$certs"
-    openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=Twitch.tv stand-in CA" \
+    # A name of its own for each CA, as Mono's store keeps the first certificate of a name.
+    openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=Twitch.tv stand-in CA $(date +%s)" \
         -keyout ca.key -out ca.crt 2>/dev/null
     openssl req -newkey rsa:2048 -nodes -subj "/CN=www.twitch.tv" -keyout server.key -out server.csr 2>/dev/null
     printf 'subjectAltName=DNS:www.twitch.tv\n' > server.ext
