@@ -50,6 +50,12 @@ Public Class FormTests
         Return name & " - " & status & vbNewLine & "https://www.twitch.tv/" & name
     End Function
 
+    ''' <summary>The title, the menus, the column headers and the box's prompt.</summary>
+    Private Shared Function Texts(ByVal form As Form1) As String()
+        Return {form.Text, form.FileToolStripMenuItem.Text, form.ExitToolStripMenuItem.Text, form.LanguageToolStripMenuItem.Text,
+                form.RefreshToolStripMenuItem.Text, form.ListView1.Columns(0).Text, form.ListView1.Columns(1).Text, form.ComboBox1.Text}
+    End Function
+
     Private Shared Sub Pick(ByVal form As Form1, ByVal index As Integer)
         form.ListView1.Items(index).Focused = True
         form.ListView1.Items(index).Selected = True
@@ -177,16 +183,12 @@ Public Class FormTests
         Setup(Nothing, "alpha")
         Dim form As Form1 = Open()
         form.FrancaisToolStripMenuItem.PerformClick()
-        Assert.Equal({"Organisateur Twitch.tv", "Ficher", "Quitter", "Langue", "Rafraichir", "Apercu", "Informations", "ENTREZ / COLLER LIEN Twitch.tv ICI"},
-                     {form.Text, form.FileToolStripMenuItem.Text, form.ExitToolStripMenuItem.Text, form.LanguageToolStripMenuItem.Text,
-                      form.RefreshToolStripMenuItem.Text, form.ListView1.Columns(0).Text, form.ListView1.Columns(1).Text, form.ComboBox1.Text})
+        Assert.Equal({"Organisateur Twitch.tv", "Ficher", "Quitter", "Langue", "Rafraichir", "Apercu", "Informations", "ENTREZ / COLLER LIEN Twitch.tv ICI"}, Texts(form))
         form = Open()
         Assert.Equal({"Ficher", "Apercu", "ENTREZ / COLLER LIEN Twitch.tv ICI"}, {form.FileToolStripMenuItem.Text, form.ListView1.Columns(0).Text, form.ComboBox1.Text})
         Assert.Equal({Row("alpha", "En-ligne")}, Rows(form))
         form.EnglishToolStripMenuItem.PerformClick()
-        Assert.Equal({"Twitch.tv Organizer", "File", "Exit", "Language", "Refresh", "Preview", "URL", "ENTER / PASTE Twitch.tv LINK HERE"},
-                     {form.Text, form.FileToolStripMenuItem.Text, form.ExitToolStripMenuItem.Text, form.LanguageToolStripMenuItem.Text,
-                      form.RefreshToolStripMenuItem.Text, form.ListView1.Columns(0).Text, form.ListView1.Columns(1).Text, form.ComboBox1.Text})
+        Assert.Equal({"Twitch.tv Organizer", "File", "Exit", "Language", "Refresh", "Preview", "URL", "ENTER / PASTE Twitch.tv LINK HERE"}, Texts(form))
         Assert.Equal({Row("alpha", "Online")}, Rows(Open()))
     End Sub
 
