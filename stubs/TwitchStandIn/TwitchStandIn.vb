@@ -5,7 +5,8 @@
 '                                       when it is live, a preview whose address holds previews-ttv
 '   GET /logos/NAME.jpg                 the channel's picture, drawn with its name
 '   GET /previews-ttv/live_NAME.jpg     the live preview of a live channel
-' Anything else is answered 404. The list is read again for each request.
+' A query part is left out, as a web server does. Anything else is answered 404. The list is read
+' again for each request.
 ' Arguments: the channels file and the server certificate (a PFX with no password).
 Module TwitchStandIn
     Private channelsFile As String
@@ -33,7 +34,7 @@ Module TwitchStandIn
                 Loop
                 Dim status As String = "200 OK"
                 Dim contentType As String = Nothing
-                Dim body As Byte() = Answer(request.Split(" "c)(1), contentType)
+                Dim body As Byte() = Answer(request.Split(" "c)(1).Split("?"c)(0), contentType)
                 If body Is Nothing Then
                     status = "404 Not Found"
                     contentType = "text/plain"
