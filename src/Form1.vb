@@ -176,7 +176,9 @@ Public Class Form1
 
     End Sub
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim TextSelected As String = ListView1.Items(ListView1.FocusedItem.Index).SubItems(2).Text
+        ' The selected row is read, as in Remove; with none selected there is nothing to view.
+        If ListView1.SelectedItems.Count = 0 Then Exit Sub
+        Dim TextSelected As String = ListView1.SelectedItems(0).SubItems(2).Text
         NavigateWebURL(TextSelected)
     End Sub
     ''' <summary>

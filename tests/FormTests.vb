@@ -140,6 +140,8 @@ Public Class FormTests
 
     <Fact>
     Public Sub ViewHandsTheSelectedLinkOn()
+        ' With no row there is nothing to view.
+        Open().Button3.PerformClick()
         ' Mono runs the link as a program path under the working folder before it looks for a
         ' browser: a script there records that it was run.
         Setup("EN", "alpha", "bravo")
