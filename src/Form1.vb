@@ -6,20 +6,24 @@ Imports System.Text
 Public Class Form1
     Public images As New ImageList
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        ' A page or picture that can't be fetched is told in a message, with no restart.
+        On Error GoTo AddFailed
         TextBox1.Text = ComboBox1.Text
 
         ComboBox1.Items.Add(ComboBox1.Text)
 
         Dim streamName As String
         ' Mid is 1-based, and asking for Len characters simply returns the rest of the string. So
-        ' a link ending in ".tv/foo" gives "foo". If ".tv/" is absent, streamName stays Nothing
-        ' and the paths below become "thumbs/.jpg".
+        ' a link ending in ".tv/foo" gives "foo". A "/", "?" or "#" after the name ends it, and
+        ' with no name, as when ".tv/" is absent, there is nothing to add.
         For i = 1 To Len(TextBox1.Text)
             If Mid(TextBox1.Text, i, 4) = ".tv/" Then
                 streamName = Mid(TextBox1.Text, i + 4, Len(TextBox1.Text))
                 Exit For
             End If
         Next
+        streamName = (streamName & "").Split("/"c, "?"c, "#"c)(0)
+        If streamName = "" Then Exit Sub
 
         Dim MyWebClient As New WebClient
         Dim strContent As String = MyWebClient.DownloadString("https://www.twitch.tv/" & streamName)
@@ -69,6 +73,8 @@ Public Class Form1
         Me.Visible = False
         Me.Close()
         Exit Sub
+AddFailed:
+        MsgBox(Err.Description)
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         ' Errors are ignored line by line, so the restart below runs even when no row is selected.

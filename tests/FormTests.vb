@@ -64,16 +64,16 @@ Public Class FormTests
     ''' <summary>Clicks Add and gives the caption of the message box it shows, closing it.</summary>
     Private Shared Function AddAndCloseMessage(ByVal form As Form1) As String
         Dim caption As String = Nothing
-        Dim timer As New Timer With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   Dim message As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(open) Not TypeOf open Is Form1)
-                                   If message Is Nothing Then Return
-                                   caption = message.Text
-                                   message.Close()
-                               End Sub
-        timer.Start()
-        form.Button1.PerformClick()
-        timer.Dispose()
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       Dim message As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(open) Not TypeOf open Is Form1)
+                                       If message Is Nothing Then Return
+                                       caption = message.Text
+                                       message.Close()
+                                   End Sub
+            timer.Start()
+            form.Button1.PerformClick()
+        End Using
         Return caption
     End Function
 
@@ -106,6 +106,16 @@ Public Class FormTests
             Assert.Equal(150, picture.Width)
         End Using
         Assert.Equal({Row("bravo", "Offline")}, Rows(Open()))
+        ' What follows the name is no part of it; the prompt names none; an unknown channel is told.
+        form = Open()
+        form.ComboBox1.Text = "https://www.twitch.tv/charlie/?referrer=raid"
+        Assert.Null(AddAndCloseMessage(form))
+        Assert.Equal("charlie https://www.twitch.tv/charlie", File.ReadAllText("data/charlie.txt"))
+        Assert.Null(AddAndCloseMessage(Open()))
+        form = Open()
+        form.ComboBox1.Text = "https://www.twitch.tv/zulu"
+        Assert.NotNull(AddAndCloseMessage(form))
+        Assert.Equal(2, Directory.GetFiles("data").Length)
     End Sub
 
     <Fact>
