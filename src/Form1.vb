@@ -207,17 +207,18 @@ AddFailed:
         fs.Close()
     End Sub
     ''' <summary>
-    ''' Each data file holds one line, "code url". Any exception ends loading for all remaining
-    ''' files with no message.
+    ''' Each data file holds one line, "code url". A file whose channel page or thumbnail can't be
+    ''' read is left out with no message; the other files still load.
     ''' </summary>
     Private Sub RefreshList()
         Dim dirs As String = Application.StartupPath & "\data"
 
         Dim Folder As String() = System.IO.Directory.GetFiles(dirs)
 
-        Try
-            For Each foundFile As String In Folder
-                Dim file As StreamReader = My.Computer.FileSystem.OpenTextFileReader(foundFile)
+        For Each foundFile As String In Folder
+            Dim file As StreamReader = Nothing
+            Try
+                file = My.Computer.FileSystem.OpenTextFileReader(foundFile)
                 Dim StringReader As String
                 Dim lineText
                 ' StringReader is never assigned, so this loop body runs exactly once per file.
@@ -229,6 +230,10 @@ AddFailed:
                     For i = 1 To Len(lineText)
                         If Mid(lineText, i, 1) = " " Then
                             Dim streamCode = Microsoft.VisualBasic.Left(lineText, i - 1)
+                            ' This is one blocking page download per channel on the UI thread,
+                            ' during Load. It comes before the picture and the row are added, so a
+                            ' failed one adds neither.
+                            Dim strContent As String = (New WebClient).DownloadString("https://www.twitch.tv/" & streamCode)
                             addImage(Application.StartupPath & "\thumbs\" & streamCode & ".jpg")
 
                             ' One image is added per item in the same order, so the item index
@@ -242,9 +247,6 @@ AddFailed:
 
                             Dim language As String = INI.GetString("MAIN", "Language", "")
 
-                            ' This is one blocking page download per channel on the UI thread,
-                            ' during Load.
-                            Dim strContent As String = (New WebClient).DownloadString("https://www.twitch.tv/" & streamCode)
                             Dim status
 
                             ' When Language is unset (""), status stays empty and neither Online
@@ -280,10 +282,11 @@ AddFailed:
                         End If
                     Next
                 Loop Until StringReader Is Nothing
-                file.Close()
-            Next
-        Catch ex As Exception
-        End Try
+            Catch ex As Exception
+            Finally
+                If file IsNot Nothing Then file.Close()
+            End Try
+        Next
     End Sub
     Private Sub load_url(ByVal strURL As String, ByVal strCode As String, ByVal strTitle As String)
         images.ImageSize = New Size(100, 100)

@@ -84,6 +84,10 @@ Public Class FormTests
         Assert.Equal({Row("alpha", "Online"), Row("bravo", "Offline"), Row("charlie", "Online")}, Rows(form))
         Assert.Equal(3, form.images.Images.Count)
         Assert.Equal("0 / 3", form.Label1.Text)
+        ' A channel whose page can't be read, here in the first file read, is left out, and only it.
+        File.WriteAllText(Directory.GetFiles("data")(0), "zulu https://www.twitch.tv/zulu")
+        File.Copy("thumbs/alpha.jpg", "thumbs/zulu.jpg")
+        Assert.Equal(2, Open().ListView1.Items.Count)
     End Sub
 
     <Fact>
