@@ -54,7 +54,7 @@ Public Class Form1
 
         ' An existing thumbnail file is the duplicate check. The language is read from the Exit
         ' menu text, not from settings.ini.
-        If My.Computer.FileSystem.FileExists("thumbs/" & streamName & ".jpg") = True Then
+        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\thumbs\" & streamName & ".jpg") = True Then
             If ExitToolStripMenuItem.Text = "Exit" Then
                 MsgBox("You already have this Twitch.tv user in your list.", vbOKOnly, "Twitch.tv Organizer")
             ElseIf ExitToolStripMenuItem.Text = "Quitter" Then
@@ -62,7 +62,7 @@ Public Class Form1
 
             End If
         Else
-            My.Computer.Network.DownloadFile(logo_url, "thumbs/" & streamName & ".jpg")
+            My.Computer.Network.DownloadFile(logo_url, Application.StartupPath & "\thumbs\" & streamName & ".jpg")
             load_url("https://www.twitch.tv/" & streamName, streamName, TextBox2.Text)
 
 
@@ -94,8 +94,8 @@ AddFailed:
             End If
         Next
 
-        My.Computer.FileSystem.DeleteFile("thumbs/" & streamName & ".jpg")
-        My.Computer.FileSystem.DeleteFile("data/" & streamName & ".txt")
+        My.Computer.FileSystem.DeleteFile(Application.StartupPath & "\thumbs\" & streamName & ".jpg")
+        My.Computer.FileSystem.DeleteFile(Application.StartupPath & "\data\" & streamName & ".txt")
 
         Process.Start(Application.ExecutablePath)
         Me.Visible = False
