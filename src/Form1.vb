@@ -211,11 +211,11 @@ AddFailed:
     ''' read is left out with no message; the other files still load.
     ''' </summary>
     Private Sub RefreshList()
-        Dim dirs As String = Application.StartupPath & "\data"
+        Dim dataFolder As String = Application.StartupPath & "\data"
 
-        Dim Folder As String() = System.IO.Directory.GetFiles(dirs)
+        Dim dataFiles As String() = System.IO.Directory.GetFiles(dataFolder)
 
-        For Each foundFile As String In Folder
+        For Each foundFile As String In dataFiles
             Dim file As StreamReader = Nothing
             Try
                 file = My.Computer.FileSystem.OpenTextFileReader(foundFile)
