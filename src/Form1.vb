@@ -41,7 +41,7 @@ Public Class Form1
         Next
 
         For B = A To Len(strContent)
-            If Mid(strContent, B, 1) = Chr(34) Then
+            If Mid(strContent, B, 1) = ControlChars.Quote Then
                 Exit For
             End If
         Next
